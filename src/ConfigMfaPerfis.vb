@@ -1,5 +1,5 @@
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 
 Public Class ConfigMfaPerfis
 
@@ -71,14 +71,14 @@ Public Class ConfigMfaPerfis
             Dim todosPerfis As List(Of MFA.PerfilInfo) = MFA.MfaConfigService.GetAllPerfisDisponiveis(idAplicacao)
 
             ' Carrega perfis com MFA obrigatório já configurado
-            Dim perfisConfigurados As List(Of GalmelioDal.UtilizadoresOrmModel.MfaPerfilObrigatorio) = MFA.MfaConfigService.GetAllPerfisConfigurados()
+            Dim perfisConfigurados As List(Of InovarDal.UtilizadoresOrmModel.MfaPerfilObrigatorio) = MFA.MfaConfigService.GetAllPerfisConfigurados()
 
             ' Mescla: marca como obrigatório se estiver na lista de configurados
             For Each perfil As MFA.PerfilInfo In todosPerfis
                 ' Configured entries are matched by IdPerfil only, with no application filter. If
                 ' an id appears more than once, the first entry wins. A profile with no entry is
                 ' loaded as optional.
-                Dim perfilConfig As GalmelioDal.UtilizadoresOrmModel.MfaPerfilObrigatorio = perfisConfigurados.FirstOrDefault(Function(x) x.IdPerfil = perfil.Id)
+                Dim perfilConfig As InovarDal.UtilizadoresOrmModel.MfaPerfilObrigatorio = perfisConfigurados.FirstOrDefault(Function(x) x.IdPerfil = perfil.Id)
                 
                 ' Verifica se é um perfil SEMPRE obrigatório
                 Dim isPerfilFixo As Boolean = IsPerfilSempreObrigatorio(perfil.Nome)
@@ -231,7 +231,7 @@ Public Class ConfigMfaPerfis
             lstDecisaoGlobal.Items.Clear()
 
             ' Obter logs de decisão global
-            Dim logs As List(Of GalmelioDal.UtilizadoresOrmModel.UtilizadorMfaLog) = MFA.MfaLogService.GetLogsDecisaoGlobal()
+            Dim logs As List(Of InovarDal.UtilizadoresOrmModel.UtilizadorMfaLog) = MFA.MfaLogService.GetLogsDecisaoGlobal()
 
             ' Verificar se há logs
             If logs Is Nothing OrElse logs.Count = 0 Then
@@ -243,7 +243,7 @@ Public Class ConfigMfaPerfis
             Dim userNames As Dictionary(Of Integer, String) = MFA.MfaLogService.GetLoginsUtilizadores(logs.Select(Function(l) l.FK_Utilizador).ToList())
 
             ' Formatar e adicionar logs
-            For Each log As GalmelioDal.UtilizadoresOrmModel.UtilizadorMfaLog In logs
+            For Each log As InovarDal.UtilizadoresOrmModel.UtilizadorMfaLog In logs
                 ' ✅/❌ status
                 Dim statusSymbol As String = If(log.Success, "✅", "❌")
 

@@ -1,5 +1,5 @@
 Public Class MyYesOrNoMessageBox
-    Inherits MilaLia.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
     <System.ComponentModel.Browsable(False)>
     Public WriteOnly Property _TituloMensagem As String

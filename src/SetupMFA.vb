@@ -1,11 +1,11 @@
 Imports System.Drawing.Imaging
 Imports System.IO
-Imports GalmelioMais.Utilizadores
+Imports InovarMais.Utilizadores
 Imports QRCoder
-Imports GalmelioServices.GLOBAL_.MFA
+Imports InovarServices.GLOBAL_.MFA
 
 Public Class SetupMFA
-    Inherits GalmelioMais.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
     Private ReadOnly _mfaService As New MfaService()
     Private ReadOnly _onCodigoValidado As Action(Of MfaSetupResult)
@@ -136,7 +136,7 @@ Public Class SetupMFA
                 Dim qrBitmap = GerarQRCode(_setupResult.ProvisioningUri, qrCodeSize)
                 Dim qrByteArray = BitmapToByteArray(qrBitmap)
 
-                pictureBoxQR.Image = New GalmelioMais.Core.Web.ImageResourceHandle(qrByteArray, "image/png")
+                pictureBoxQR.Image = New InovarMais.Core.Web.ImageResourceHandle(qrByteArray, "image/png")
                 ' Disposing here is fine because the PNG bytes were already copied into
                 ' qrByteArray.
                 qrBitmap.Dispose()
@@ -284,7 +284,7 @@ Public Class SetupMFA
             If String.IsNullOrWhiteSpace(email) OrElse Not email.Contains("@") Then
                 ' Tenta MembershipUser
                 Try
-                    Dim membershipUser = GalmelioServices.GalmelioMembership.GetUser(_userIdentifier)
+                    Dim membershipUser = InovarMais.Utilizadores.Utilizadores.InovarMembership.GetUser(_userIdentifier)
                     If membershipUser IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(membershipUser.Email) Then
                         email = membershipUser.Email
                     End If
