@@ -249,11 +249,9 @@ Namespace Gizmox.WebGUI.Forms
         ''' <summary>
         ''' A click on a check box changes its value at once, as in the browser.
         ''' </summary>
-        Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
-            MyBase.OnCurrentCellDirtyStateChanged(e)
-            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is SWF.DataGridViewCheckBoxCell Then
-                CommitEdit(SWF.DataGridViewDataErrorContexts.Commit)
-            End If
+        Protected Overrides Sub OnCellContentClick(e As SWF.DataGridViewCellEventArgs)
+            MyBase.OnCellContentClick(e)
+            If TypeOf CurrentCell Is SWF.DataGridViewCheckBoxCell Then CommitEdit(SWF.DataGridViewDataErrorContexts.Commit)
         End Sub
     End Class
 
