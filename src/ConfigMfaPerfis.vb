@@ -292,6 +292,11 @@ Public Class ConfigMfaPerfis
                 End If
             Next
 
+            ' Checked exactly when every editable row is; set without rewriting the rows.
+            RemoveHandler chkSelecionarTudo.CheckedChanged, AddressOf chkSelecionarTudo_CheckedChanged
+            chkSelecionarTudo.Checked = totalLinhas > 0 AndAlso linhasObrigatorias = totalLinhas
+            AddHandler chkSelecionarTudo.CheckedChanged, AddressOf chkSelecionarTudo_CheckedChanged
+
         Catch ex As Exception
             ' Silenciar erro - apenas para atualizar o estado visual
         End Try
