@@ -45,14 +45,14 @@ Public MustInherit Class DialogTest
     End Sub
 
     ''' <summary>
-    ''' Types each key as the keyboard does: the box's key handling may refuse it, else it is added.
+    ''' Types each key as the keyboard does: the box's key handling may refuse it, else it is added up to MaxLength.
     ''' </summary>
     Protected Shared Sub TypeKeys(form As Form, name As String, keys As String)
         Dim box = Find(Of TextBox)(form, name)
         For Each key In keys
             Dim e As New KeyPressEventArgs(key)
             ControlMethod("OnKeyPress").Invoke(box, {e})
-            If Not e.Handled Then box.AppendText(key)
+            If Not e.Handled AndAlso box.TextLength < box.MaxLength Then box.AppendText(key)
         Next
     End Sub
 
