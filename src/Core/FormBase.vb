@@ -8,7 +8,7 @@ Namespace Global.InovarMais.Core.Web
     End Class
 
     ''' <summary>
-    ''' An image sent to the browser as its bytes, e.g. a PNG for a PictureBox.
+    ''' An image sent to the browser as its bytes, e.g. a PNG for a PictureBox; the content type is the browser's.
     ''' </summary>
     Public Class ImageResourceHandle
         Inherits Gizmox.WebGUI.Common.Resources.ResourceHandle
@@ -17,10 +17,7 @@ Namespace Global.InovarMais.Core.Web
 
         Public Sub New(data As Byte(), contentType As String)
             _data = data
-            Me.ContentType = contentType
         End Sub
-
-        Public ReadOnly Property ContentType As String
 
         Public Overrides ReadOnly Property Data As Byte()
             Get

@@ -13,7 +13,6 @@ Namespace Global.InovarDal.UtilizadoresOrmModel
     ''' A user's MFA: the TOTP secret (none for the e-mail method) and the method, "App" or "Email".
     ''' </summary>
     Public Class UtilizadorMfa
-        Public Property FK_Utilizador As Integer
         Public Property SecretKey As String
         Public Property Method As String
         Public Property ActivatedAt As DateTime
@@ -33,7 +32,6 @@ Namespace Global.InovarDal.UtilizadoresOrmModel
     ''' A temporary exception from MFA; DeletedOn is set when it is revoked.
     ''' </summary>
     Public Class UtilizadorMfaExcecao
-        Public Property FK_Utilizador As Integer
         Public Property DataExpiracao As DateTime
         Public Property Motivo As String
         Public Property ConcedidoPor As String

@@ -13,9 +13,8 @@ Namespace Global.InovarServices.GLOBAL_.MFA
         End Function
 
         Public Shared Function GetMfaInfo(idUtilizador As Integer) As UtilizadorMfa
-            Return MfaDatabase.Query("SELECT FK_Utilizador, SecretKey, Method, ActivatedAt, LastUsedAt FROM UtilizadorMfa WHERE FK_Utilizador = @p0",
+            Return MfaDatabase.Query("SELECT SecretKey, Method, ActivatedAt, LastUsedAt FROM UtilizadorMfa WHERE FK_Utilizador = @p0",
                 Function(r) New UtilizadorMfa With {
-                    .FK_Utilizador = CInt(r("FK_Utilizador")),
                     .SecretKey = If(IsDBNull(r("SecretKey")), Nothing, CStr(r("SecretKey"))),
                     .Method = CStr(r("Method")),
                     .ActivatedAt = CDate(r("ActivatedAt")),

@@ -12,10 +12,9 @@ Namespace Global.InovarServices.GLOBAL_.MFA
         ''' The user's latest exception, revoked or expired ones included; Nothing if none was ever granted.
         ''' </summary>
         Public Shared Function ObterExcecao(idUtilizador As Integer) As UtilizadorMfaExcecao
-            Return MfaDatabase.Query("SELECT FK_Utilizador, DataExpiracao, Motivo, ConcedidoPor, DeletedOn FROM UtilizadorMfaExcecao " &
+            Return MfaDatabase.Query("SELECT DataExpiracao, Motivo, ConcedidoPor, DeletedOn FROM UtilizadorMfaExcecao " &
                                      "WHERE FK_Utilizador = @p0 ORDER BY Id DESC LIMIT 1",
                 Function(r) New UtilizadorMfaExcecao With {
-                    .FK_Utilizador = CInt(r("FK_Utilizador")),
                     .DataExpiracao = CDate(r("DataExpiracao")),
                     .Motivo = CStr(r("Motivo")),
                     .ConcedidoPor = If(IsDBNull(r("ConcedidoPor")), Nothing, CStr(r("ConcedidoPor"))),
