@@ -21,7 +21,7 @@ Namespace Global.InovarMais.Utilizadores.Utilizadores
                 Function(r) New Utilizador With {
                     .Id = CInt(r("Id")),
                     .Login = CStr(r("Login")),
-                    .Email = If(IsDBNull(r("Email")), Nothing, CStr(r("Email")))
+                    .Email = TryCast(r("Email"), String)
                 }, value).FirstOrDefault()
         End Function
 

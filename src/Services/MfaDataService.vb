@@ -15,7 +15,7 @@ Namespace Global.InovarServices.GLOBAL_.MFA
         Public Shared Function GetMfaInfo(idUtilizador As Integer) As UtilizadorMfa
             Return MfaDatabase.Query("SELECT SecretKey, Method, ActivatedAt, LastUsedAt FROM UtilizadorMfa WHERE FK_Utilizador = @p0",
                 Function(r) New UtilizadorMfa With {
-                    .SecretKey = If(IsDBNull(r("SecretKey")), Nothing, CStr(r("SecretKey"))),
+                    .SecretKey = TryCast(r("SecretKey"), String),
                     .Method = CStr(r("Method")),
                     .ActivatedAt = CDate(r("ActivatedAt")),
                     .LastUsedAt = MfaDatabase.Nullable(Of DateTime)(r("LastUsedAt"))

@@ -17,7 +17,7 @@ Namespace Global.InovarServices.GLOBAL_.MFA
                 Function(r) New UtilizadorMfaExcecao With {
                     .DataExpiracao = CDate(r("DataExpiracao")),
                     .Motivo = CStr(r("Motivo")),
-                    .ConcedidoPor = If(IsDBNull(r("ConcedidoPor")), Nothing, CStr(r("ConcedidoPor"))),
+                    .ConcedidoPor = TryCast(r("ConcedidoPor"), String),
                     .DeletedOn = MfaDatabase.Nullable(Of DateTime)(r("DeletedOn"))
                 }, idUtilizador).FirstOrDefault()
         End Function

@@ -65,8 +65,8 @@ Namespace Global.InovarServices.GLOBAL_.MFA
                 .LogDate = CDate(r("LogDate")),
                 .EventType = CStr(r("EventType")),
                 .Success = CBool(r("Success")),
-                .IpAddress = If(IsDBNull(r("IpAddress")), Nothing, CStr(r("IpAddress"))),
-                .Notes = If(IsDBNull(r("Notes")), Nothing, CStr(r("Notes")))
+                .IpAddress = TryCast(r("IpAddress"), String),
+                .Notes = TryCast(r("Notes"), String)
             }
         End Function
 
