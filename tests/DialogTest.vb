@@ -82,6 +82,13 @@ Public MustInherit Class DialogTest
         Return New Totp(Base32Encoding.ToBytes(secret)).ComputeTotp(DateTime.UtcNow.AddSeconds(-30 * stepsAgo))
     End Function
 
+    ''' <summary>
+    ''' A six-digit code other than the one given.
+    ''' </summary>
+    Protected Shared Function WrongCode(code As String) As String
+        Return If(code = "123456", "654321", "123456")
+    End Function
+
     Protected Shared Function EmailCode(email As String()) As String
         Return Text.RegularExpressions.Regex.Match(email(2), ">(\d{6})<").Groups(1).Value
     End Function

@@ -69,7 +69,7 @@ Public Class JobTests
         Dim form As New ValidateOTC(1, "joana", secret, Ip, Sub() validado += 1, "xunit") With {.MfaLogService = New MfaLogService()}
         form.ShowDialog()
 
-        TypeKeys(form, "txtCodigo", If(Totp(secret) = "123456", "654321", "123456"))
+        TypeKeys(form, "txtCodigo", WrongCode(Totp(secret)))
         PressEnter(form, "txtCodigo")
         Assert.StartsWith("❌ Código inválido!", Messages().Single())
         Assert.Equal(0, validado)

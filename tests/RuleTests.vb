@@ -89,7 +89,7 @@ Public Class RuleTests
 
         Click(setup, "btnEnviarCodigoEmail")
         Dim code = EmailCode(Emails.Single())
-        Find(Of TextBox)(setup, "txtCodigoValidacao").Text = If(code = "123456", "654321", "123456")
+        Find(Of TextBox)(setup, "txtCodigoValidacao").Text = WrongCode(code)
         Click(setup, "btnValidarCodigo")
         Assert.StartsWith("❌ Código inválido!", Messages().Last())
 
@@ -163,7 +163,7 @@ Public Class RuleTests
         Dim code = EmailCode(Emails.Single())
         Dim codigo = Find(Of TextBox)(form, "txtCodigo")
         For tentativa = 1 To 3
-            codigo.Text = If(code = "123456", "654321", "123456")
+            codigo.Text = WrongCode(code)
             Click(form, "btnValidar")
         Next
         Assert.Equal("⚠️ Demasiadas tentativas. Solicite um novo código por email.", Find(Of Label)(form, "lblEmailStatus").Text)
