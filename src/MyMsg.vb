@@ -69,7 +69,7 @@ Friend Class MyMsg
 
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action)
-        YN(body, "AVISO", False, yes, Nothing, W_WIDTH, W_HEIGHT)
+        YN(body, "AVISO", showCloseButton, yes, Nothing, W_WIDTH, W_HEIGHT)
     End Sub
 
 
@@ -137,7 +137,7 @@ Friend Class MyMsg
 
 
     Friend Shared Sub YN(body As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object)
-        YN(body, "AVISO", False, yes, yes_param, Nothing, Nothing, W_WIDTH, W_HEIGHT)
+        YN(body, "AVISO", showCloseButton, yes, yes_param, Nothing, Nothing, W_WIDTH, W_HEIGHT)
     End Sub
 
 
@@ -167,16 +167,10 @@ Friend Class MyMsg
 
 
     ''' <summary>
-    ''' Actions and parameters go into Shared fields, which belong to the class for the whole
-    ''' process, not to this dialog. The handlers read them at click time, so a later call of this
-    ''' overload replaces them for any dialog still open.
+    ''' Each handler keeps this call's own action and parameter, so dialogs open at once do not
+    ''' share them.
     ''' </summary>
     Friend Shared Sub YN(body As String, subject As String, showCloseButton As Boolean, yes As Action(Of Object), yes_param As Object, no As Action(Of Object), no_param As Object, width As Integer, height As Integer)
-        _yes = yes
-        _no = no
-        _yes_param = yes_param
-        _no_param = no_param
-
         Dim mob As New MyYesOrNoMessageBox
         mob._ConteudoMensagem = body
         mob._TituloMensagem = subject
@@ -185,25 +179,9 @@ Friend Class MyMsg
         mob.Height = height
 
 
-        If Not yes Is Nothing Then AddHandler mob.BotaoSimClicked, AddressOf InvokeYesMethod
-        If Not no Is Nothing Then AddHandler mob.BotaoNaoClicked, AddressOf InvokeNoMethod
+        If Not yes Is Nothing Then AddHandler mob.BotaoSimClicked, Sub() yes.Invoke(yes_param)
+        If Not no Is Nothing Then AddHandler mob.BotaoNaoClicked, Sub() no.Invoke(no_param)
         mob.ShowDialog()
-    End Sub
-
-    Private Shared _yes As Action(Of Object)
-    Private Shared _no As Action(Of Object)
-    Private Shared _yes_param As Object
-    Private Shared _no_param As Object
-
-    ''' <summary>
-    ''' Attached only when yes was not Nothing, so _yes is set whenever this runs for that dialog.
-    ''' </summary>
-    Private Shared Sub InvokeYesMethod()
-        _yes.Invoke(_yes_param)
-    End Sub
-
-    Private Shared Sub InvokeNoMethod()
-        _no.Invoke(_no_param)
     End Sub
 
 

@@ -409,11 +409,11 @@ Public Class SetupMFA
                 End If
 
                 If codigoDigitado = _emailCode Then
+                    ' Guarda método 'Email' na BD (sem secret key)
+                    MfaDataService.SaveEmailMethod(_idUtilizador, _userNameLog, _userIp)
                     ' The flag must be set before Me.Close(). Otherwise FormClosing sees no
                     ' validation and also calls _onCancelado after the success callback.
                     _codigoValidado = True
-                    ' Guarda método 'Email' na BD (sem secret key)
-                    MfaDataService.SaveEmailMethod(_idUtilizador, _userNameLog, _userIp)
                     ' The e-mail method has no secret. Callers receive empty SecretKey and
                     ' ProvisioningUri and must not treat them as a TOTP setup.
                     _onCodigoValidado?.Invoke(New MfaSetupResult() With {.SecretKey = "", .ProvisioningUri = ""})
@@ -431,11 +431,11 @@ Public Class SetupMFA
                 End If
 
                 If _mfaService.VerifyMfaCode(_setupResult.SecretKey, codigoDigitado, 30) Then
-                    ' Same order as the e-mail branch: set the flag first so that closing the form
-                    ' does not report a cancellation.
-                    _codigoValidado = True
                     ' Guarda método 'App' com secret key
                     MfaDataService.SaveSecretKey(_idUtilizador, _setupResult.SecretKey, _userNameLog, _userIp, "App")
+                    ' Same order as the e-mail branch: set the flag after the save and before closing,
+                    ' so that closing the form does not report a cancellation.
+                    _codigoValidado = True
                     _onCodigoValidado?.Invoke(_setupResult)
                     Me.Close()
                 Else

@@ -217,6 +217,13 @@ Public Class JobTests
         Answer(True)
         Assert.Equal((1, 0), (sim, nao))
         Assert.Empty(Application.OpenForms.OfType(Of MyYesOrNoMessageBox)())
+
+        ' Two questions open at once: the first one's Sim runs its own action with its own parameter.
+        Dim respostas As New List(Of String)
+        MyMsg.YN("Primeira?", Sub(p) respostas.Add($"sim {p}"), "A", Sub(p) respostas.Add($"não {p}"), "A")
+        MyMsg.YN("Segunda?", Sub(p) respostas.Add($"só sim {p}"), "B")
+        Click(Application.OpenForms.OfType(Of MyYesOrNoMessageBox)().First(), "BtSim")
+        Assert.Equal({"sim A"}, respostas)
     End Sub
 
 End Class
