@@ -1,4 +1,4 @@
--- The MFA tables, and the two tables of the program that they refer to. Run each time a database is opened.
+-- The MFA tables, and the two tables of the program that they refer to. Run the first time the program opens a database file.
 
 CREATE TABLE IF NOT EXISTS Tb_Utilizador (
     Id INTEGER PRIMARY KEY,
