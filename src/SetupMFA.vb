@@ -126,7 +126,7 @@ Public Class SetupMFA
                 Return
             End If
 
-            ' Gera o setup - agora recebe MfaSetupResult
+            ' Gera o setup
             _setupResult = _mfaService.GenerateMfaSetup(_userIdentifier, _issuer)
 
             ' QR CODE - COM TRY/CATCH PARA NÃO FALHAR SE HOUVER PROBLEMA

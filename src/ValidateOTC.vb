@@ -156,14 +156,14 @@ Public Class ValidateOTC
             ' Validações básicas
             If String.IsNullOrEmpty(codigo) Then
                 MyMsg.W("Por favor, introduza o código de 6 dígitos.", "Código Obrigatório")
-                txtCodigo.Focus() ' USAR FOCUS
+                txtCodigo.Focus()
                 Return
             End If
 
             If codigo.Length <> 6 Then
                 MyMsg.W("O código deve ter exatamente 6 dígitos." & vbCrLf & _
                         "Você introduziu " & codigo.Length & " dígito(s).", "Código Inválido")
-                txtCodigo.Focus() ' USAR FOCUS
+                txtCodigo.Focus()
                 Return
             End If
 
@@ -230,7 +230,7 @@ Public Class ValidateOTC
                              "• A hora do dispositivo está sincronizada" & vbCrLf & _
                              "• O código não expirou"), "Erro")
             txtCodigo.Clear()
-            txtCodigo.Focus() ' USAR FOCUS
+            txtCodigo.Focus()
         End If
     End Sub
 
@@ -239,7 +239,7 @@ Public Class ValidateOTC
     ''' </summary>
     Public Sub LimparCodigo()
         txtCodigo.Clear()
-        txtCodigo.Focus() ' USAR FOCUS
+        txtCodigo.Focus()
     End Sub
 
     ''' <summary>
