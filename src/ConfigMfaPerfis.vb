@@ -91,9 +91,8 @@ Public Class ConfigMfaPerfis
                 dgvPerfis.Rows.Add(perfil.Nome, isObrigatorio)
                 
                 ' Aplica estilo visual diferente para perfis fixos
-                Dim rowIndex As Integer = dgvPerfis.Rows.Count - 1
                 ' Rows cannot be added by the user, so the last row is always the one just added.
-                Dim row As DataGridViewRow = dgvPerfis.Rows(rowIndex)
+                Dim row As DataGridViewRow = dgvPerfis.Rows(dgvPerfis.Rows.Count - 1)
                 ' Fixed rows are marked ReadOnly, which also keeps them out of select-all and out
                 ' of the select-all count.
                 If isPerfilFixo Then

@@ -13,7 +13,7 @@ Public Class CopyToClipboardControl
         ' One field serves every call, so a failure message shows the text from the most recent
         ' call.
         _textToCopy = textToCopy
-        DirectCast(ctrl, Component).ClientAction = GetClientAction(textToCopy)
+        ctrl.ClientAction = GetClientAction(textToCopy)
     End Sub
 
     Private Function GetClientAction(textToCopy As String) As RegisteredClientAction

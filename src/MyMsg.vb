@@ -120,8 +120,8 @@ Friend Class MyMsg
 
 
         ' Binding to yes.Invoke keeps this dialog's own delegate, so no shared state is involved.
-        If Not yes Is Nothing Then AddHandler mob.BotaoSimClicked, New MyYesOrNoMessageBox.BotaoSimClickedEventHandler(AddressOf yes.Invoke)
-        If Not no Is Nothing Then AddHandler mob.BotaoNaoClicked, New MyYesOrNoMessageBox.BotaoNaoClickedEventHandler(AddressOf no.Invoke)
+        If Not yes Is Nothing Then AddHandler mob.BotaoSimClicked, AddressOf yes.Invoke
+        If Not no Is Nothing Then AddHandler mob.BotaoNaoClicked, AddressOf no.Invoke
         mob.ShowDialog()
     End Sub
 
