@@ -97,7 +97,7 @@ Public Class ConfigMfaPerfis
                 ' of the select-all count.
                 If isPerfilFixo Then
                     ' Desabilita edição da célula e adiciona estilo visual
-                    row.Cells(1).ReadOnly = True
+                    row.Cells(colMfaObrigatorio.Index).ReadOnly = True
                     row.DefaultCellStyle.BackColor = Drawing.Color.FromArgb(255, 243, 205) ' Amarelo claro
                     row.DefaultCellStyle.ForeColor = Drawing.Color.FromArgb(133, 100, 4) ' Marrom escuro
                 End If
@@ -130,7 +130,7 @@ Public Class ConfigMfaPerfis
         Dim totalObrigatorio As Integer = 0
         For Each row As DataGridViewRow In dgvPerfis.Rows
             ' This counts every row, fixed ones included, and a null cell counts as optional.
-            If Not row.IsNewRow AndAlso row.Cells(1).Value IsNot Nothing AndAlso CBool(row.Cells(1).Value) Then
+            If Not row.IsNewRow AndAlso row.Cells(colMfaObrigatorio.Index).Value IsNot Nothing AndAlso CBool(row.Cells(colMfaObrigatorio.Index).Value) Then
                 totalObrigatorio += 1
             End If
         Next
@@ -154,7 +154,7 @@ Public Class ConfigMfaPerfis
                         ' The saved value comes from the grid cell, not from the row's
                         ' PerfilMfaConfig, whose MfaObrigatorio keeps the value it had at load
                         ' time. An empty cell saves as False.
-                        Dim mfaObrigatorio As Boolean = If(row.Cells(1).Value IsNot Nothing, CBool(row.Cells(1).Value), False)
+                        Dim mfaObrigatorio As Boolean = If(row.Cells(colMfaObrigatorio.Index).Value IsNot Nothing, CBool(row.Cells(colMfaObrigatorio.Index).Value), False)
 
                         ' Garante que os perfis sempre obrigatórios permanecem obrigatórios
                         If IsPerfilSempreObrigatorio(nomePerfil) Then
@@ -193,8 +193,8 @@ Public Class ConfigMfaPerfis
 
             For Each row As DataGridViewRow In dgvPerfis.Rows
                 ' ReadOnly rows keep their value, so fixed profiles stay obligatory.
-                If Not row.IsNewRow AndAlso Not row.Cells(1).ReadOnly Then
-                    row.Cells(1).Value = selecionar
+                If Not row.IsNewRow AndAlso Not row.Cells(colMfaObrigatorio.Index).ReadOnly Then
+                    row.Cells(colMfaObrigatorio.Index).Value = selecionar
                 End If
             Next
 
@@ -210,7 +210,7 @@ Public Class ConfigMfaPerfis
     ''' </summary>
     Private Sub dgvPerfis_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvPerfis.CellValueChanged
         ' A negative RowIndex is the header. Only the MFA column affects the totals.
-        If e.RowIndex >= 0 AndAlso e.ColumnIndex = 1 Then
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex = colMfaObrigatorio.Index Then
             AtualizarContador()
             AtualizarCheckboxSelecionarTudo()
         End If
@@ -283,9 +283,9 @@ Public Class ConfigMfaPerfis
             For Each row As DataGridViewRow In dgvPerfis.Rows
                 ' Only editable rows are counted, so fixed profiles never affect the select-all
                 ' state.
-                If Not row.IsNewRow AndAlso Not row.Cells(1).ReadOnly Then
+                If Not row.IsNewRow AndAlso Not row.Cells(colMfaObrigatorio.Index).ReadOnly Then
                     totalLinhas += 1
-                    If row.Cells(1).Value IsNot Nothing AndAlso CBool(row.Cells(1).Value) Then
+                    If row.Cells(colMfaObrigatorio.Index).Value IsNot Nothing AndAlso CBool(row.Cells(colMfaObrigatorio.Index).Value) Then
                         linhasObrigatorias += 1
                     End If
                 End If
