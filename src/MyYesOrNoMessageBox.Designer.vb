@@ -12,11 +12,11 @@ Partial Class MyYesOrNoMessageBox
         MyBase.Dispose(disposing)
     End Sub
 
-    'Required by the Web.FormBase Designer.
+    'Required by the Windows Form Designer.
     Private components As System.ComponentModel.IContainer
 
-    ' NOTE: The following procedure is required by the Web.FormBase Designer
-    ' It can be modified using the Web.FormBase Designer.  
+    ' NOTE: The following procedure is required by the Windows Form Designer
+    ' It can be modified using the Windows Form Designer.  
     ' Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
