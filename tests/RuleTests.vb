@@ -50,7 +50,7 @@ Public Class RuleTests
         Click(setup, "btnValidarCodigo")
         Assert.Equal("O código deve ter 6 dígitos!", Messages().Last())
 
-        TypeKeys(setup, "txtCodigoValidacao", If(Totp(setup.SecretKey) = "123", "999", "456"))
+        Find(Of TextBox)(setup, "txtCodigoValidacao").Text = WrongCode(Totp(setup.SecretKey))
         Click(setup, "btnValidarCodigo")
         Assert.StartsWith("❌ Código MFA inválido!", Messages().Last())
         Assert.Equal("", Find(Of TextBox)(setup, "txtCodigoValidacao").Text)
